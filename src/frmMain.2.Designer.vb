@@ -1,0 +1,57 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents btnLoad As System.Windows.Forms.ToolStripButton
+    Friend WithEvents StatusStrip As System.Windows.Forms.StatusStrip
+    Friend WithEvents TabControl As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents lvWord1 As System.Windows.Forms.ListView
+    Friend WithEvents lvWord1Col1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lvWord1Col3 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lvWord1Col4 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ToolStripStatusLabel As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Timer As System.Windows.Forms.Timer
+    Friend WithEvents txtFilter As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents Timer2 As System.Windows.Forms.Timer
+    Friend WithEvents btnSave As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnAdd As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnModify As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnDelete As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnUp As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnDown As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents lvWord2 As System.Windows.Forms.ListView
+    Friend WithEvents lvWord2Col1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lvWord2Col3 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lvWord2Col4 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents btnOptions As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents menuResetTables As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents menuImportTable As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuExportTable As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveFileDialog As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents btnInfo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage5 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage6 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage7 As System.Windows.Forms.TabPage
+    Friend WithEvents lvWord3 As System.Windows.Forms.ListView
+    Friend WithEvents lvWord3Col1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lvWord3Col3 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lvWord3Col4 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lvPP1 As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lvPPCol1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lvPPCol2 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lvWord4 As System.Windows.Forms.ListView
+    Friend WithEvents lvWord4Col1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lvWord4Col3 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lvWord4Col4 As System.Windows.Forms.ColumnHeader
+End Class
