@@ -4,7 +4,6 @@ Imports System.Text
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Dim SysPPTabVersion As String
     'lvWordItems(index).Text 漢字
     'lvWordItems(index).SubItems(1) 標音台羅
     'lvWordItems(index).SubItems(2) 標音數字
