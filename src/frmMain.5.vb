@@ -267,7 +267,10 @@ Partial Public Class frmMain
                     fName = Replace("hkim_word_XX.tab", "XX", i)
                     File.Delete(szAppPath & fName)
                 Next
-                File.Delete(szAppPath & "hkim_phrase_XX.tab")
+                For i As Integer = 1 To 6
+                    fName = Replace("hkim_phrase_XX.tab", "XX", i)
+                    File.Delete(szAppPath & fName)
+                Next
             Catch ex As Exception
                 MsgBox("指定的檔案正在使用中，重設動作尚未完成！", MsgBoxStyle.Exclamation, "重設所有表格")
             End Try
