@@ -7,6 +7,6 @@ dotnet build src/HKIMEditor.vbproj -nologo -v q
 stubs/install-tables.sh
 export MONO_IOMAP=all USERPROFILE="${USERPROFILE:-$HOME}"
 if [ -z "${DISPLAY:-}" ]; then
-  exec xvfb-run -a -s "-screen 0 1280x1024x24" mono src/bin/Debug/net48/HKIMEditor.exe
+  exec xvfb-run -a -s "-screen 0 1280x1024x24" sh -c 'openbox & exec mono src/bin/Debug/net48/HKIMEditor.exe'
 fi
 exec mono src/bin/Debug/net48/HKIMEditor.exe
