@@ -95,7 +95,7 @@ Partial Public Class frmMain
             ' 第一次詢問，先嘗試應用程式所在目錄進行檢查
             blnFound = False
             ' The file number is the page index plus 1, so page 0 reads hkim_word_1.tab.
-            strFileName = szAppPath & Replace("hkim_word_XX.tab", "XX", intCount + 1)
+            strFileName = Application.StartupPath & "\" & Replace("hkim_word_XX.tab", "XX", intCount + 1)
             If File.Exists(strFileName) Then
                 blnFound = True
             End If
@@ -169,7 +169,7 @@ Partial Public Class frmMain
 
             ' 第一次詢問，先嘗試應用程式所在目錄進行檢查
             blnFound = False
-            strFileName = szAppPath & Replace("hkim_phrase_XX.tab", "XX", intCount + 1)
+            strFileName = Application.StartupPath & "\" & Replace("hkim_phrase_XX.tab", "XX", intCount + 1)
             If File.Exists(strFileName) Then
                 blnFound = True
             End If
