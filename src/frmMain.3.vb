@@ -383,7 +383,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub SaveWordTable(Optional ByVal Index As Integer = -1)
+    Private Function SaveWordTable(Optional ByVal Index As Integer = -1) As Boolean
         Dim SaveFileBuf() As Byte
         Dim TextFileEncoder As UnicodeEncoding
         Dim FileStream As FileStream
@@ -406,7 +406,7 @@ Partial Public Class frmMain
         If Not WaitForSingleObject(hMutex, 5000) = 0 Then
             ' Stop function because multiple instance have runs.
             MsgBox("資料庫忙碌中，請稍後再試。", MsgBoxStyle.Exclamation, "無法寫入資料庫")
-            Exit Sub
+            Exit Function
         End If
 
         IterateFrom = 0
@@ -445,7 +445,8 @@ Partial Public Class frmMain
         Next
 
         ReleaseMutex(hMutex)
-    End Sub
+        Return True
+    End Function
 
     ''' <summary>
     ''' Writes each phrase table with one line per reading, expanding the U+3000-joined groups.

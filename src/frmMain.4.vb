@@ -573,7 +573,7 @@ Partial Public Class frmMain
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
 
         ' 儲存單詞
-        Call SaveWordTable(-1)
+        If Not SaveWordTable(-1) Then Exit Sub
 
         ' 儲存片語
         Call SavePhraseTable(-1)

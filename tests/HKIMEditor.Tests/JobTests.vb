@@ -391,6 +391,9 @@ Public Class JobTests
                    Dim main As frmMain = Ui.StartProgram()
                    Ui.ClickRow(main.lvWord1, 3)
                    main.btnDelete.PerformClick()
+                   main.TabControl.SelectedIndex = 6
+                   Ui.ClickRow(main.lvPP1, 3)
+                   main.btnDelete.PerformClick()
                    Dim held As New System.Threading.ManualResetEventSlim(), release As New System.Threading.ManualResetEventSlim()
                    Dim holder As New System.Threading.Thread(Sub()
                                                                  Dim h As IntPtr = CreateMutex(IntPtr.Zero, False, "FE316B3A-74A3-43A4-99F8-4E8B2D7E02E9")
@@ -403,11 +406,13 @@ Public Class JobTests
                    held.Wait()
                    Dim seen As New List(Of String)
                    Ui.AnswerMsgBox("OK", seen)
-                   Ui.SendKey(main.lvWord1, Keys.Control Or Keys.S)
+                   Ui.SendKey(main.lvPP1, Keys.Control Or Keys.S)
                    release.Set()
                    holder.Join()
                    Assert.Equal({"無法寫入資料庫"}, seen)
                    Assert.Equal(Ui.ReadTable(Ui.SystemDir, Word1), Ui.ReadTable(Ui.UserDir, Word1))
+                   Assert.Equal(Ui.ReadTable(Ui.SystemDir, Phrase1), Ui.ReadTable(Ui.UserDir, Phrase1))
+                   Assert.True(main.btnSave.Enabled)
                End Sub)
     End Sub
 End Class
