@@ -111,10 +111,7 @@ Friend Module Ui
     ''' <summary>Lets the program's timers (the filter's among them) run for a while.</summary>
     Public Sub Pump(ByVal milliseconds As Integer)
         Dim deadline As Date = Date.Now.AddMilliseconds(milliseconds)
-        Do While Date.Now < deadline
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Loop
+        PumpUntil(Function() Date.Now >= deadline)
     End Sub
 
     ''' <summary>Queues an answer for the next modal form of that type (MessageBoxForm for MsgBox).</summary>
