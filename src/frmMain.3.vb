@@ -207,11 +207,11 @@ Partial Public Class frmMain
         Select Case TabControl.SelectedIndex
             Case 0 To 5
                 ' Text matching Regex_Filter is a prefix match on the item text. Any other text is
-                ' a substring match on subitems 2 and 3, the characters and the comment.
+                ' a substring match on subitems 1 and 2.
                 If Regex_Filter.IsMatch(szFilter) Then
                     If item.Text.IndexOf(szFilter) <> 0 Then Return False
                     IsMatch = True
-                ElseIf (item.SubItems.Item(2).Text.IndexOf(szFilter) >= 0 OrElse item.SubItems.Item(3).Text.IndexOf(szFilter) >= 0) Then
+                ElseIf (item.SubItems.Item(1).Text.IndexOf(szFilter) >= 0 OrElse item.SubItems.Item(2).Text.IndexOf(szFilter) >= 0) Then
                     IsMatch = True
                 End If
             Case Else
@@ -280,7 +280,7 @@ Partial Public Class frmMain
                 If Not (tempsource.IndexOf(szFilter) = 0) Then Continue For
             ElseIf iFilterMode = 2 Then
                 ' 一般篩選
-                If llvwItem.SubItems.Item(2).Text.IndexOf(szFilter) < 0 AndAlso llvwItem.SubItems.Item(3).Text.IndexOf(szFilter) < 0 Then
+                If llvwItem.SubItems.Item(1).Text.IndexOf(szFilter) < 0 AndAlso llvwItem.SubItems.Item(2).Text.IndexOf(szFilter) < 0 Then
                     Continue For
                 End If
             End If

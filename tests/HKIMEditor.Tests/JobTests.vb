@@ -43,7 +43,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J03_FilterByPinyinPrefixOrCharactersAndCommentKeepsOneFilterPerTab()
+    Public Sub J03_FilterByPinyinPrefixOrToneShapeOrCharactersKeepsOneFilterPerTab()
         Ui.Run(Sub()
                    Dim main As frmMain = Ui.StartProgram()
                    Assert.True(main.txtFilter.Font.Italic)
@@ -52,11 +52,14 @@ Public Class JobTests
                    main.txtFilter.Text = "ga"
                    Ui.Pump(600)
                    Assert.Equal({"家", "加", "嘉"}, Ui.Texts(main.lvWord1, 2))
-                   ' Other text is looked for in the characters and in the comment (屋下\屋家).
+                   ' Other text is looked for in the tone shape and in the characters, not in the comment (屋下\屋家).
+                   main.txtFilter.Text = "ngaiˇ"
+                   Ui.Pump(600)
+                   Assert.Equal({"ngai11"}, Ui.Texts(main.lvWord1))
                    main.txtFilter.Text = "家"
                    Ui.Pump(600)
-                   Assert.Equal({"ga24", "vug2"}, Ui.Texts(main.lvWord1))
-                   Assert.Equal("共 2 筆資料", main.ToolStripStatusLabel.Text)
+                   Assert.Equal({"ga24"}, Ui.Texts(main.lvWord1))
+                   Assert.Equal("共 1 筆資料", main.ToolStripStatusLabel.Text)
 
                    main.TabControl.SelectedIndex = 6
                    Assert.True(main.txtFilter.Font.Italic)
@@ -68,7 +71,7 @@ Public Class JobTests
 
                    main.TabControl.SelectedIndex = 0
                    Assert.Equal("家", main.txtFilter.Text)
-                   Assert.Equal(2, main.lvWord1.Items.Count)
+                   Assert.Equal(1, main.lvWord1.Items.Count)
                End Sub)
     End Sub
 
