@@ -708,11 +708,13 @@ Partial Public Class frmMain
 
                             End If
 
-                            ' In modify mode the row is already in the list, so the dialog only
-                            ' selects it at the position found above.
+                            ' In modify mode the row is already in the list, one place before the
+                            ' position found above, so it is selected there and nothing is inserted.
                             If frmPPEdit.ModifyMode = False Then
                                 ' 修改模式時不需在清單插入項目
                                 .Items.Insert(ListOrder, lvPPItems(CurrentPage - 6).Items(DialogReturn))
+                            Else
+                                ListOrder -= 1
 
                             End If
 

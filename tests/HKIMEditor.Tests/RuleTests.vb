@@ -154,8 +154,8 @@ Public Class ErrorPathTests
                    Dim seen As New List(Of String)
                    Ui.Answer("frmPPEdit", Sub(f)
                                               Dim dlg As frmPPEdit = CType(f, frmPPEdit)
-                                              dlg.txtPrefix.Text = "一"
-                                              dlg.txtPP.Text = "一半"
+                                              dlg.txtPrefix.Text = "天"
+                                              dlg.txtPP.Text = "天地"
                                               dlg.btnAdd.PerformClick()
                                               Ui.Press(dlg, "確定")
                                           End Sub)
@@ -163,14 +163,15 @@ Public Class ErrorPathTests
                    Ui.Answer("frmPPEdit", Sub(f)
                                               Dim dlg As frmPPEdit = CType(f, frmPPEdit)
                                               Assert.Equal("編輯相關字詞", dlg.Text)
-                                              Assert.Equal({"一下", "一定", "一半", "一屋人"}, dlg.listPP.Items.Cast(Of String).ToArray())
+                                              Assert.Equal({"天地", "天光"}, dlg.listPP.Items.Cast(Of String).ToArray())
                                               Ui.Press(dlg, "確定")
                                           End Sub)
                    main.btnAdd.PerformClick()
                    Assert.Equal({"匯入現有項目"}, seen)
+                   ' The merged entry is the tab's last; it stays in place and is the selected row.
                    Assert.Equal({"一", "人", "大", "天"}, Ui.Texts(main.lvPP1))
-                   Assert.Equal("一下　一定　一半　一屋人", main.lvPPItems(0).Items(0).SubItems(1).Text)
-                   Assert.Equal("3　1　0　0", main.lvPPItems(0).Items(0).SubItems(2).Text)
+                   Assert.Equal("天地　天光", main.lvPPItems(0).Items(3).SubItems(1).Text)
+                   Assert.Equal({"天"}, main.lvPP1.SelectedItems.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
 
                    ' A character beyond U+FFFF takes two code units and sorts after every other one.
                    Ui.Answer("frmPPEdit", Sub(f)
