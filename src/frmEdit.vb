@@ -52,8 +52,9 @@ Public Class frmEdit
             ' Check for duplicated word/phrase entry
             Dim i As Integer
             ' A match needs both the same spelling and the same characters; one Yes ends the scan.
+            ' In modify mode the entry being edited is no duplicate of itself.
             For i = 0 To .lvWordItems(idx).Items.Length - 1
-                If .lvWordItems(idx).Items(i).Text = txtPinyin.Text AndAlso .lvWordItems(idx).Items(i).SubItems(2).Text = txtCand.Text Then
+                If .lvWordItems(idx).Items(i).Text = txtPinyin.Text AndAlso .lvWordItems(idx).Items(i).SubItems(2).Text = txtCand.Text AndAlso Not (.DialogMode = dlgMode.WordModify AndAlso i = .DialogParam) Then
                     Dim strMsg As String = ""
                     Select Case .DialogMode
                         Case dlgMode.WordAdd

@@ -131,16 +131,21 @@ Public Class ErrorPathTests
                    Assert.Equal(9, main.lvWord1.Items.Count)
                    Assert.False(main.btnSave.Enabled)
 
+                   ' Edited into another entry it asks; edited in its comment alone it is no duplicate of itself.
                    Ui.ClickRow(main.lvWord1, 3)
                    Ui.Answer("frmEdit", Sub(f)
                                             Dim dlg As frmEdit = CType(f, frmEdit)
                                             Assert.False(dlg.btnOK.Enabled)
+                                            dlg.txtCand.Text = "加"
+                                            Ui.Press(dlg, "確定")
+                                            dlg.txtCand.Text = "嘉"
                                             dlg.txtComment.Text = "嘉義"
                                             Assert.True(dlg.btnOK.Enabled)
                                             Ui.Press(dlg, "確定")
                                         End Sub)
-                   Ui.AnswerMsgBox("Yes", seen)
+                   Ui.AnswerMsgBox("No", seen)
                    main.btnModify.PerformClick()
+                   Assert.Equal({"重覆的字詞條目", "重覆的字詞條目"}, seen)
                    Assert.Equal("嘉義", main.lvWord1.Items(3).SubItems(3).Text)
                    Assert.True(main.btnSave.Enabled)
                End Sub)
