@@ -28,9 +28,9 @@ Partial Public Class frmMain
             Case 0 To 5
                 With lvWordItems(i)
                     lv = lvWord(i)
-                    ' Rows are deleted only while more than one is visible, so the list keeps at
+                    ' Rows are deleted only while the table holds more than one, so it keeps at
                     ' least one row.
-                    If lv.Items.Count > 1 Then
+                    If .Items.Length > 1 Then
                         idx = lv.SelectedItems(0).Index
                         sidx = lv.Items(idx).Tag
                         lv.Items(idx).Remove()
@@ -58,7 +58,7 @@ Partial Public Class frmMain
 
             Case Else
                 lv = lvPPWord(i - 6)
-                If lv.Items.Count > 1 Then
+                If lvPPItems(i - 6).Items.Length > 1 Then
                     idx = lv.SelectedItems(0).Index
                     sidx = lv.Items(idx).Tag
                     lv.Items(idx).Remove()
@@ -234,9 +234,9 @@ Partial Public Class frmMain
                 enabledDelete = False
                 enabledModify = False
                 If totalItems > 0 AndAlso lvPPWord(tcIndex - 6).SelectedItems.Count > 0 Then
-                    ' A phrase entry can be deleted when column 3 contains a Y anywhere, and can
-                    ' always be modified once selected.
-                    enabledDelete = lvPPItems(tcIndex - 6).Items(lvPPWord(tcIndex - 6).SelectedItems(0).Tag).SubItems(3).Text.IndexOf("Y") >= 0
+                    ' A phrase entry can be deleted only when column 3 contains no N, as on
+                    ' selection, and can always be modified once selected.
+                    enabledDelete = lvPPItems(tcIndex - 6).Items(lvPPWord(tcIndex - 6).SelectedItems(0).Tag).SubItems(3).Text.IndexOf("N") < 0
                     enabledModify = True
                 End If
         End Select

@@ -138,10 +138,25 @@ Public Class JobTests
                        Assert.Same(main.lvWordItems(0).Items(i), main.lvWord1.Items(i))
                    Next
 
+                   ' The only row that a filter shows is deleted too, and the filter is then cleared.
+                   main.setFilterHint(False)
+                   main.txtFilter.Text = "𠊎"
+                   Ui.Pump(600)
+                   Ui.ClickRow(main.lvWord1, 0)
+                   main.btnDelete.PerformClick()
+                   Assert.Equal({"阿", "家", "加", "學", "人", "天", "屋"}, Ui.Texts(main.lvWord1, 2))
+                   Assert.True(main.txtFilter.Font.Italic)
+
+                   ' 一 holds built-in words (flag N), so it is not deletable, whether shown by the tab or clicked.
                    main.TabControl.SelectedIndex = 6
+                   Assert.True(main.lvPP1.Items(0).Selected)
+                   Assert.False(main.btnDelete.Enabled)
                    Ui.ClickRow(main.lvPP1, 0)
                    Assert.False(main.btnDelete.Enabled)
-                   Ui.ClickRow(main.lvPP1, 3)
+                   main.setFilterHint(False)
+                   main.txtFilter.Text = "光"
+                   Ui.Pump(600)
+                   Ui.ClickRow(main.lvPP1, 0)
                    main.btnDelete.PerformClick()
                    Assert.Equal({"一", "人", "大"}, Ui.Texts(main.lvPP1))
                    Assert.Equal(2, CInt(main.lvPPItems(0).Items(2).Tag))
