@@ -47,11 +47,11 @@ Partial Public Class frmMain
         Dim ImportFile As String
         Dim IsTXT As Boolean
 
-        ' Opened before the Try, so an error while reading the archive itself is not handled by
-        ' the Catch below.
-        Dim zip1 As ZipFile = ZipFile.Read(OpenFileDialog.FileName)
+        Dim zip1 As ZipFile = Nothing
 
         Try
+            ' Opened inside the Try, so a file that is not a zip archive is reported below.
+            zip1 = ZipFile.Read(OpenFileDialog.FileName)
             For Each zip As ZipEntry In zip1.Entries
                 ms = New MemoryStream()
                 zip.Extract(ms)
@@ -80,10 +80,10 @@ Partial Public Class frmMain
                 Else
                     TableLine = UTF8Encoding.GetString(ms.GetBuffer()).Replace(Convert.ToChar(65279), "")
                 End If
-                ' Everything up to and including the first "?" in the whole text is dropped,
-                ' wherever that "?" occurs.
+                ' Everything up to and including the first "?" is dropped when that "?" is on the
+                ' first line.
                 CutLinePos = TableLine.IndexOf(Convert.ToChar(63)) ''//移除第一行的"?"號
-                If CutLinePos >= 0 Then
+                If CutLinePos >= 0 AndAlso CutLinePos < TableLine.IndexOf(Chr(10)) Then
                     TableLine = TableLine.Substring(CutLinePos + 1)
                 End If
 
@@ -172,11 +172,11 @@ Partial Public Class frmMain
                             End If
                             blIsRead = False
                             ' The phrase key starts with the decimal code point of the first
-                            ' character, e.g. "一" -> 19968. Here any substring match counts as a
-                            ' duplicate.
+                            ' character, e.g. "一" -> 19968. A row that begins with the whole key,
+                            ' words included, is a duplicate.
                             Key = CStr(Char.ConvertToUtf32(items(0).Trim(), 0)) & vbTab & items(0).Trim() & vbTab & items(1).Trim() ''//符號 = KEY
                             For Each tmpLine As String In ImportTMP ''檢查符號是否已存在？
-                                If tmpLine.Contains(Key) Then
+                                If tmpLine.StartsWith(Key & vbTab, StringComparison.Ordinal) Then
                                     blIsRead = True '' //符號已存在，不必再加入了
                                     Exit For
                                 End If
@@ -233,8 +233,8 @@ Partial Public Class frmMain
                 ms.Close()
             Next
         Catch ex As Exception
-            ms.Close()
-            zip1.Dispose()
+            ms?.Close()
+            zip1?.Dispose()
             TableBuf = Nothing
             MsgBox("匯入檔案時發生錯誤！", MsgBoxStyle.Exclamation, szTitle)
             Exit Sub

@@ -363,7 +363,7 @@ Public Class JobTests
                    Dim zipPath As String = Path.Combine(Ui.UserProfile, "import.zip")
                    Using zip As New Ionic.Zip.ZipFile()
                        zip.AddEntry("hkim_word_1.csv", """四縣腔"",""1""" & vbCrLf & """ga31"",""gaˋ"",""假"",""借""" & vbCrLf & """ga24"",""gaˊ"",""家"",""""" & vbCrLf, System.Text.Encoding.UTF8)
-                       zip.AddEntry("phrase.txt", "四縣腔關聯詞" & vbTab & "1" & vbLf & "一" & vbTab & "一半" & vbLf, System.Text.Encoding.Unicode)
+                       zip.AddEntry("phrase.txt", "四縣腔關聯詞" & vbTab & "1" & vbLf & "一" & vbTab & "一半" & vbLf & "一" & vbTab & "一屋" & vbLf, System.Text.Encoding.Unicode)
                        zip.Save(zipPath)
                    End Using
                    Dim seen As New List(Of String)
@@ -380,8 +380,11 @@ Public Class JobTests
                    Assert.Equal(10, main.lvWord1.Items.Count)
                    Assert.Single(Ui.Texts(main.lvWord1, 2).Where(Function(c) c = "家"))
                    Assert.Contains("嘉", Ui.Texts(main.lvWord1, 2))
-                   Assert.Contains("一半", main.lvPP1.Items(0).SubItems(1).Text)
-                   Assert.Equal(4, main.lvPP1.Items(0).SubItems(1).Text.Split(ChrW(&H3000)).Length)
+                   ' 一屋 is its own word, though 一屋人 begins with it.
+                   Dim words() As String = main.lvPP1.Items(0).SubItems(1).Text.Split(ChrW(&H3000))
+                   Assert.Equal(5, words.Length)
+                   Assert.Contains("一半", words)
+                   Assert.Contains("一屋", words)
                End Sub)
     End Sub
 

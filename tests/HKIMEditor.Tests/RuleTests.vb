@@ -192,10 +192,17 @@ Public Class ErrorPathTests
     End Sub
 
     <Fact>
-    Public Sub ImportWritesNoTableForAnEntryThatNamesNoTabOrAddsNoRow()
+    Public Sub ImportWritesNoTableForAFileThatIsNoZipOrAnEntryThatNamesNoTabOrAddsNoRow()
         Ui.Run(Sub()
                    Dim main As frmMain = Ui.StartProgram()
                    Dim zipPath As String = Path.Combine(Ui.UserProfile, "other.zip")
+                   File.WriteAllText(zipPath, "ga31,假")
+                   Dim seen As New List(Of String)
+                   Ui.AnswerMsgBox("Yes")
+                   Ui.Answer("DialogForm", Sub(f) Ui.ChooseFile(f, zipPath, "Open"))
+                   Ui.AnswerMsgBox("OK", seen)
+                   main.menuImportTable.PerformClick()
+                   Assert.Equal({"匯入表格"}, seen)
                    Using zip As New Ionic.Zip.ZipFile()
                        zip.AddEntry("other.csv", """不存在"",""1""" & vbCrLf & """ga31"",""gaˋ"",""假"",""""" & vbCrLf, System.Text.Encoding.UTF8)
                        zip.AddEntry("same.csv", """海陸腔"",""1""" & vbCrLf & """ga53"",""gaˋ"",""家"",""""" & vbCrLf, System.Text.Encoding.UTF8)
