@@ -298,6 +298,8 @@ Jump:
         Dim iSelectedIndex As Integer = listPP.SelectedIndex
         Dim iStep As Integer
         Dim sTmp As String = listPP.SelectedItem
+        ' The word's counter and editable flag move with it.
+        Dim sTmpCounter As String = listCounter.Items(iSelectedIndex), sTmpEditable As String = listEditable.Items(iSelectedIndex)
         If CType(sender, Button).Name = "btnUp" Then
             iStep = -1
         Else
@@ -305,6 +307,10 @@ Jump:
         End If
         listPP.Items.RemoveAt(iSelectedIndex)
         listPP.Items.Insert(iSelectedIndex + iStep, sTmp)
+        listCounter.Items.RemoveAt(iSelectedIndex)
+        listCounter.Items.Insert(iSelectedIndex + iStep, sTmpCounter)
+        listEditable.Items.RemoveAt(iSelectedIndex)
+        listEditable.Items.Insert(iSelectedIndex + iStep, sTmpEditable)
         listPP.SelectedIndex = iSelectedIndex + iStep
         listPP.Focus()
         CheckModify()
@@ -344,13 +350,13 @@ Jump:
             btnDown.Enabled = False
             btnDelete.Enabled = False
         Else
+            btnUp.Enabled = Not listPP.SelectedIndex = 0
+            btnDown.Enabled = Not listPP.SelectedIndex = listPP.Items.Count - 1
             ' Words not marked "Y" offer no Delete.
             If Not listEditable.Items(listPP.SelectedIndex).Equals("Y") Then
                 btnDelete.Enabled = False
                 Exit Sub
             End If
-            btnUp.Enabled = Not listPP.SelectedIndex = 0
-            btnDown.Enabled = Not listPP.SelectedIndex = listPP.Items.Count - 1
             btnDelete.Enabled = True
         End If
     End Sub
