@@ -134,6 +134,7 @@ Partial Public Class frmMain
                     ' restored.
                     If bTabDamageCount = 1 Then
                         MsgBox("「教育部臺灣客語拼音輸入法」主要資料庫因不明原因毀損且無法還原，建議您重新安裝一次本輸入法！", MsgBoxStyle.Exclamation, "資料庫毀損")
+                        ReleaseMutex(hMutex)
                         End
                     End If
                     ' Shows this notice only once, even if several tables are damaged.
