@@ -264,11 +264,11 @@ Partial Public Class frmMain
                 ' File.Delete raises no error for a missing file, so only a file in use stops the
                 ' loop. Any files after it are then left in place.
                 For i As Integer = 1 To 11
-                    fName = Replace("hkim_word_XX.tab", "XX", i)
+                    fName = Replace(WORDTABLE_FILENAME, "XX", i)
                     File.Delete(szAppPath & fName)
                 Next
                 For i As Integer = 1 To 6
-                    fName = Replace("hkim_phrase_XX.tab", "XX", i)
+                    fName = Replace(PHRASETABLE_FILENAME, "XX", i)
                     File.Delete(szAppPath & fName)
                 Next
             Catch ex As Exception
@@ -332,7 +332,7 @@ Partial Public Class frmMain
         For tab = 0 To 5
 
             ' Read and load table file
-            w = Replace("hkim_word_XX.tab", "XX", tab + 1)
+            w = Replace(WORDTABLE_FILENAME, "XX", tab + 1)
             fs = New FileStream(szAppPath & w, FileMode.Open, FileAccess.Read)
             br = New BinaryReader(fs)
             bytes = br.ReadBytes(fs.Length)
@@ -366,7 +366,7 @@ Partial Public Class frmMain
                 ms1.Position = 0
 
                 ' Read and load table file 2
-                w = Replace("hkim_phrase_XX.tab", "XX", tab + 1)
+                w = Replace(PHRASETABLE_FILENAME, "XX", tab + 1)
                 fs = New FileStream(szAppPath & w, FileMode.Open, FileAccess.Read)
                 br = New BinaryReader(fs)
                 bytes = br.ReadBytes(fs.Length)
@@ -394,9 +394,9 @@ Partial Public Class frmMain
                 ms2.Position = 0
 
                 ' Save to output file
-                fName = Replace("hkim_word_XX.tab", "XX", tab + 1).Replace("tab", "csv")
+                fName = Replace(WORDTABLE_FILENAME, "XX", tab + 1).Replace("tab", "csv")
                 ' "hkim_phrase_3.tab" becomes "hkim_phrase_3.csv".
-                pName = Replace("hkim_phrase_XX.tab", "XX", tab + 1).Replace("tab", "csv")
+                pName = Replace(PHRASETABLE_FILENAME, "XX", tab + 1).Replace("tab", "csv")
                 zip.AddEntry(fName, ms1)
                 zip.AddEntry(pName, ms2)
                 ' DotNetZip reads entry streams during Save, so the archive is saved here, before

@@ -208,7 +208,7 @@ Partial Public Class frmMain
                             TableBuf.Append(ImportTMP.Item(i))
                         Next
                         ' Table indexes 0-5 map to hkim_word_1 through hkim_word_6.
-                        OLTableFile = Replace("hkim_word_XX.tab", "XX", CutLinePos + 1)
+                        OLTableFile = Replace(WORDTABLE_FILENAME, "XX", CutLinePos + 1)
                     Else
                         For i = 0 To ImportTMP.Count - 1
                             items = ImportTMP(i).Split(vbTab)
@@ -218,7 +218,7 @@ Partial Public Class frmMain
                             items = Nothing
                         Next
                         ' Table indexes 6-11 map to hkim_phrase_1 through hkim_phrase_6.
-                        OLTableFile = Replace("hkim_phrase_XX.tab", "XX", CutLinePos - 6 + 1)
+                        OLTableFile = Replace(PHRASETABLE_FILENAME, "XX", CutLinePos - 6 + 1)
                     End If
                     ' szAppPath is joined without a separator, so it must already end with one.
                     ImportFile = szAppPath & OLTableFile

@@ -95,14 +95,14 @@ Partial Public Class frmMain
             ' 第一次詢問，先嘗試應用程式所在目錄進行檢查
             blnFound = False
             ' The file number is the page index plus 1, so page 0 reads hkim_word_1.tab.
-            strFileName = Application.StartupPath & "\" & Replace("hkim_word_XX.tab", "XX", intCount + 1)
+            strFileName = Application.StartupPath & "\" & Replace(WORDTABLE_FILENAME, "XX", intCount + 1)
             If File.Exists(strFileName) Then
                 blnFound = True
             End If
 
             ' 第二次詢問，如果不存在，則系統組態位置
             If blnFound = False Then
-                strFileName = szSysPath & Replace("hkim_word_XX.tab", "XX", intCount + 1)
+                strFileName = szSysPath & Replace(WORDTABLE_FILENAME, "XX", intCount + 1)
                 If File.Exists(strFileName) Then
                     blnFound = True
                 End If
@@ -169,14 +169,14 @@ Partial Public Class frmMain
 
             ' 第一次詢問，先嘗試應用程式所在目錄進行檢查
             blnFound = False
-            strFileName = Application.StartupPath & "\" & Replace("hkim_phrase_XX.tab", "XX", intCount + 1)
+            strFileName = Application.StartupPath & "\" & Replace(PHRASETABLE_FILENAME, "XX", intCount + 1)
             If File.Exists(strFileName) Then
                 blnFound = True
             End If
 
             ' 第二次詢問，如果不存在，則系統組態位置
             If blnFound = False Then
-                strFileName = szSysPath & Replace("hkim_phrase_XX.tab", "XX", intCount + 1)
+                strFileName = szSysPath & Replace(PHRASETABLE_FILENAME, "XX", intCount + 1)
                 If File.Exists(strFileName) Then
                     blnFound = True
                 End If

@@ -24,7 +24,7 @@ Partial Public Class frmMain
             Dim objPPList As ClvPPItems
 
             ' Index 0 gives "hkim_phrase_1.tab"; the number is not zero-padded.
-            szFilename = Replace("hkim_phrase_XX.tab", "XX", iPPTabIndex + 1)
+            szFilename = Replace(PHRASETABLE_FILENAME, "XX", iPPTabIndex + 1)
 
             objPPList = lvPPItems(iPPTabIndex)
 
@@ -140,9 +140,9 @@ Partial Public Class frmMain
                             ' Later readings are appended with U+3000 as the separator.
                             ' SavePhraseTable splits on the same character, so a reading must not
                             ' contain it.
-                            objPPList.Items(ii - 1).SubItems(1).Text &= ChrW(&H3000) & Arrstr(k)
-                            objPPList.Items(ii - 1).SubItems(2).Text &= ChrW(&H3000) & ArrInt(k)
-                            objPPList.Items(ii - 1).SubItems(3).Text &= ChrW(&H3000) & ArrPoint(k)
+                            objPPList.Items(ii - 1).SubItems(1).Text &= PP_SPLIT_CHAR & Arrstr(k)
+                            objPPList.Items(ii - 1).SubItems(2).Text &= PP_SPLIT_CHAR & ArrInt(k)
+                            objPPList.Items(ii - 1).SubItems(3).Text &= PP_SPLIT_CHAR & ArrPoint(k)
                         End If
                     Next
                     szTmpTarget = words(0)
@@ -433,7 +433,7 @@ Partial Public Class frmMain
                 sb.Append(String.Concat(Tone_Multi2Single(iTabIndex, objItem.Text), vbTab, objItem.SubItems(2).Text, vbTab, objItem.SubItems(4).Text, vbTab, szTmp, vbTab, objItem.SubItems(5).Text, vbLf))
             Next
             SaveFileBuf = TextFileEncoder.GetBytes(sb.ToString())
-            szDatabaseFile = Replace("hkim_word_XX.tab", "XX", iTabIndex + 1)
+            szDatabaseFile = Replace(WORDTABLE_FILENAME, "XX", iTabIndex + 1)
             ' FileMode.Create truncates any existing file.
             FileStream = New FileStream(szAppPath & szDatabaseFile, FileMode.Create, FileAccess.Write)
             ' Writing a byte array ignores the writer's encoding. UnicodeEncoding.GetBytes adds no
@@ -480,10 +480,10 @@ Partial Public Class frmMain
             TextFileEncoder = New UnicodeEncoding()
             unique_count = 0
             For Each objItem In objList.Items
-                taiwanese_count = objItem.SubItems(2).Text.Split(ChrW(&H3000))
-                orderpronuns = objItem.SubItems(3).Text.Split(ChrW(&H3000))
+                taiwanese_count = objItem.SubItems(2).Text.Split(PP_SPLIT_CHAR)
+                orderpronuns = objItem.SubItems(3).Text.Split(PP_SPLIT_CHAR)
                 stridx = 0
-                For Each vocab In objItem.SubItems(1).Text.Split(ChrW(&H3000))
+                For Each vocab In objItem.SubItems(1).Text.Split(PP_SPLIT_CHAR)
                     sb.Append(String.Concat(objItem.Text, ControlChars.Tab, vocab, ControlChars.Tab, taiwanese_count(stridx), ControlChars.Tab, orderpronuns(stridx), vbLf))
                     stridx = stridx + 1
                     unique_count = unique_count + 1
@@ -493,7 +493,7 @@ Partial Public Class frmMain
             ' every group has been expanded.
             sb.Insert(0, String.Concat(PPTabVersion, " ", Hex(unique_count).ToLower(), vbLf))
             SaveFileBuf = TextFileEncoder.GetBytes(sb.ToString())
-            szDatabaseFile = Replace("hkim_phrase_XX.tab", "XX", iTabIndex + 1)
+            szDatabaseFile = Replace(PHRASETABLE_FILENAME, "XX", iTabIndex + 1)
             FileStream = New FileStream(szAppPath & szDatabaseFile, FileMode.Create, FileAccess.Write)
             FileWriter = New BinaryWriter(FileStream, Encoding.Unicode)
             FileWriter.Write(SaveFileBuf)

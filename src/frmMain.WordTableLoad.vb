@@ -46,7 +46,7 @@ Partial Public Class frmMain
             Do
                 Dim szWordTabName As String, hMFile As FileStream, mBinReader As BinaryReader, DBytes() As Byte
                 ' nTab 0 gives "hkim_word_1.tab", and 5 gives "hkim_word_6.tab".
-                szWordTabName = Replace("hkim_word_XX.tab", "XX", nTab + 1)
+                szWordTabName = Replace(WORDTABLE_FILENAME, "XX", nTab + 1)
                 lvWordItems = Me.lvWordItems(nTab)
                 If Not System.IO.File.Exists(szAppPath & szWordTabName) Then
                     If Not System.IO.File.Exists(szSysPath & szWordTabName) Then
@@ -160,7 +160,7 @@ Partial Public Class frmMain
                         Dim nTabNo As Integer
                         For nTabNo = 0 To 5
                             Dim szWordTabName As String
-                            szWordTabName = Replace("hkim_word_XX.tab", "XX", nTabNo + 1)
+                            szWordTabName = Replace(WORDTABLE_FILENAME, "XX", nTabNo + 1)
                             System.IO.File.Delete(szAppPath & szWordTabName)
                         Next
                         ' The nested call takes the mutex again, so it is released here first to

@@ -17,7 +17,7 @@ Public Class frmPPEdit
             Dim sOriText As String = frmMain.lvPPItems(frmMain.TabControl.SelectedIndex - 6).Items(frmMain.DialogParam).SubItems.Item(1).Text
             Dim ssb As New System.Text.StringBuilder
             For i As Integer = 0 To listPP.Items.Count - 1
-                If i = 0 Then ssb.Append(listPP.Items.Item(i)) Else ssb.Append("　" & listPP.Items.Item(i))
+                If i = 0 Then ssb.Append(listPP.Items.Item(i)) Else ssb.Append(PP_SPLIT_CHAR & listPP.Items.Item(i))
             Next
             btnOK.Enabled = If(sOriText = ssb.ToString, False, True)
         End If
@@ -40,9 +40,9 @@ Public Class frmPPEdit
             Else
                 Dim itm As ListViewItem = frmMain.lvPPItems(frmMain.TabControl.SelectedIndex - 6).Items(frmMain.DialogParam)
                 Dim sCounterAll As String = itm.SubItems(2).Text
-                Dim splitCounter As String() = sCounterAll.Split("　"c)
+                Dim splitCounter As String() = sCounterAll.Split(PP_SPLIT_CHAR)
                 Dim sEditableAll As String = itm.SubItems(3).Text
-                Dim splitEditable As String() = sEditableAll.Split("　"c)
+                Dim splitEditable As String() = sEditableAll.Split(PP_SPLIT_CHAR)
                 Dim ctr As Integer = 0
                 ModifyMode = True
                 txtPrefix.Text = itm.Text
@@ -50,7 +50,7 @@ Public Class frmPPEdit
                 ' Counters and editable flags are read by the same index as the words. The counter
                 ' and flag sub-items must hold at least as many entries as the word sub-item, or
                 ' this throws.
-                For Each p As String In itm.SubItems(1).Text.Split("　"c)
+                For Each p As String In itm.SubItems(1).Text.Split(PP_SPLIT_CHAR)
                     listPP.Items.Add(p)
                     listCounter.Items.Add(splitCounter(ctr))
                     listEditable.Items.Add(splitEditable(ctr))
@@ -81,9 +81,9 @@ Public Class frmPPEdit
                     ssbCounter.Append(listCounter.Items.Item(i))
                     ssbEditable.Append(listEditable.Items.Item(i))
                 Else
-                    ssbPP.Append("　" & listPP.Items.Item(i))
-                    ssbCounter.Append("　" & listCounter.Items.Item(i))
-                    ssbEditable.Append("　" & listEditable.Items.Item(i))
+                    ssbPP.Append(PP_SPLIT_CHAR & listPP.Items.Item(i))
+                    ssbCounter.Append(PP_SPLIT_CHAR & listCounter.Items.Item(i))
+                    ssbEditable.Append(PP_SPLIT_CHAR & listEditable.Items.Item(i))
                 End If
             Next
             If frmMain.DialogParam < 0 Then ' 新增模式
@@ -97,9 +97,9 @@ Public Class frmPPEdit
                 Next
                 If Not IsNothing(itm) Then
                     If MsgBox("您所指定的漢字已有相關字詞條目，您是否要將原有相關字詞合併至您目前新增的項目後再繼續編輯？", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "匯入現有項目") = MsgBoxResult.Yes Then
-                        Dim oriSplitPP As String() = itm.SubItems(1).Text.Split("　"c)
-                        Dim oriSplitCounter As String() = itm.SubItems(2).Text.Split("　"c)
-                        Dim oriSplitEditable As String() = itm.SubItems(3).Text.Split("　"c)
+                        Dim oriSplitPP As String() = itm.SubItems(1).Text.Split(PP_SPLIT_CHAR)
+                        Dim oriSplitCounter As String() = itm.SubItems(2).Text.Split(PP_SPLIT_CHAR)
+                        Dim oriSplitEditable As String() = itm.SubItems(3).Text.Split(PP_SPLIT_CHAR)
                         Dim iOriCtr As Integer = 0
 
 
@@ -235,7 +235,7 @@ Jump:
     End Sub
     Private Sub btnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAdd.Click
         ' Full-width spaces are removed because they separate words in the stored text.
-        Dim str As String = txtPP.Text.Trim.Replace("　", "")
+        Dim str As String = txtPP.Text.Trim.Replace(PP_SPLIT_CHAR, "")
         Dim idx As Integer = listPP.FindStringExact(str)
         If idx >= 0 Then
             MsgBox("已有相同之項目！！", MsgBoxStyle.Information, "新增相關字詞")
