@@ -17,7 +17,7 @@ Partial Public Class frmMain
 
     Private Sub btnDelete_Click(sender As System.Object, e As System.EventArgs) Handles btnDelete.Click
 
-        Dim i As Object = TabControl.SelectedIndex
+        Dim i As Integer = TabControl.SelectedIndex
         Dim j As Integer
         Dim idx As Integer
         Dim lv As ListView
@@ -121,11 +121,11 @@ Partial Public Class frmMain
         Dim lvi As ListViewItem
         Dim filter As String
 
-        Dim idx1 As Object = TabControl.SelectedIndex
+        Dim tcIndex As Integer = TabControl.SelectedIndex
         ' Only the word tables, tabs 0 to 5, can be reordered.
-        If idx1 >= 6 Then Return
-        Dim lv As ListView = lvWord(idx1)
-        With lvWordItems(idx1)
+        If tcIndex >= 6 Then Return
+        Dim lv As ListView = lvWord(tcIndex)
+        With lvWordItems(tcIndex)
             idx = lv.SelectedItems(0).Index
             j = lv.Items(idx).Tag
             moveTo = IIf(CType(sender, ToolStripButton).Name = "btnUp", -1, 1)
@@ -152,7 +152,7 @@ Partial Public Class frmMain
             .Items(j + moveTo).Tag = j + moveTo
 
             ' Remembers the moved entry by its new array index.
-            preWordSelectedTag(idx1) = j + moveTo
+            preWordSelectedTag(tcIndex) = j + moveTo
 
             filter = ""
             ' Italic text in the filter box counts as no filter.
@@ -174,8 +174,8 @@ Partial Public Class frmMain
             Else
                 setFilterHint(True)
                 Timer2.Enabled = False
-                preWordFilter(idx1) = ""
-                ShowWordTable(idx1)
+                preWordFilter(tcIndex) = ""
+                ShowWordTable(tcIndex)
             End If
         End With
 

@@ -389,7 +389,7 @@ Partial Public Class frmMain
         Dim FileStream As FileStream
         Dim objList As ClvWordItems
         Dim szDatabaseFile As String
-        Dim IterateFrom, IterateTo As Object
+        Dim IterateFrom, IterateTo As Integer
         Dim iTabIndex As Integer
         Dim sb As StringBuilder
         Dim szTmp As String
@@ -457,7 +457,7 @@ Partial Public Class frmMain
         Dim FileStream As FileStream
         Dim objList As ClvPPItems
         Dim szDatabaseFile As String
-        Dim IterateFrom, IterateTo As Object
+        Dim IterateFrom, IterateTo As Integer
         Dim iTabIndex As Integer
         Dim sb As StringBuilder
         Dim FileWriter As BinaryWriter

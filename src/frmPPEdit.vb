@@ -198,14 +198,14 @@ Public Class frmPPEdit
                 ' 30 plus a new 25: 30 moves to slot 3, the loop stops at 20, and the new item
                 ' goes in slot 2.
                 Dim lKey As Long = UTF16Value(txtPrefix.Text)
-                Dim num0 As Object = 0
+                Dim iNewIndex As Integer = 0
                 ReDim Preserve .lvPPItems(.TabControl.SelectedIndex - 6).Items(.lvPPItems(.TabControl.SelectedIndex - 6).Items.Length)
                 For i As Integer = .lvPPItems(.TabControl.SelectedIndex - 6).Items.Length - 2 To 0 Step -1
                     If lKey > UTF16Value(.lvPPItems(.TabControl.SelectedIndex - 6).Items(i).Text) Then
                         ' The comparison is strict, so an item with an equal key is shifted as
-                        ' well. If no smaller key exists, num0 stays 0 and the new item goes
+                        ' well. If no smaller key exists, iNewIndex stays 0 and the new item goes
                         ' first.
-                        num0 = i + 1
+                        iNewIndex = i + 1
                         Exit For
                     Else
                         .lvPPItems(.TabControl.SelectedIndex - 6).Items(i + 1) = .lvPPItems(.TabControl.SelectedIndex - 6).Items(i)
@@ -214,12 +214,12 @@ Public Class frmPPEdit
                         .lvPPItems(.TabControl.SelectedIndex - 6).Items(i + 1).Tag = i + 1
                     End If
                 Next
-                .lvPPItems(.TabControl.SelectedIndex - 6).Items(num0) = New ListViewItem(txtPrefix.Text)
-                .lvPPItems(.TabControl.SelectedIndex - 6).Items(num0).SubItems.Add(ssbPP.ToString)
-                .lvPPItems(.TabControl.SelectedIndex - 6).Items(num0).SubItems.Add(ssbCounter.ToString)
-                .lvPPItems(.TabControl.SelectedIndex - 6).Items(num0).SubItems.Add(ssbEditable.ToString)
-                .lvPPItems(.TabControl.SelectedIndex - 6).Items(num0).Tag = num0
-                .DialogReturn = num0
+                .lvPPItems(.TabControl.SelectedIndex - 6).Items(iNewIndex) = New ListViewItem(txtPrefix.Text)
+                .lvPPItems(.TabControl.SelectedIndex - 6).Items(iNewIndex).SubItems.Add(ssbPP.ToString)
+                .lvPPItems(.TabControl.SelectedIndex - 6).Items(iNewIndex).SubItems.Add(ssbCounter.ToString)
+                .lvPPItems(.TabControl.SelectedIndex - 6).Items(iNewIndex).SubItems.Add(ssbEditable.ToString)
+                .lvPPItems(.TabControl.SelectedIndex - 6).Items(iNewIndex).Tag = iNewIndex
+                .DialogReturn = iNewIndex
             Else ' 修改模式
                 ' Edit mode rewrites the three sub-items in place, so the item's position and Tag
                 ' stay unchanged.

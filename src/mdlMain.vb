@@ -172,7 +172,7 @@ Module mdlMain
   End Function
 
   Public Function Tone_Compare(ByVal TuneMode As Integer, ByRef pinyin1 As String, ByRef pinyin2 As String) As Integer
-    Dim s1 As Object, s2 As Object
+    Dim s1 As String, s2 As String
 
     s1 = Tone_Multi2Single(TuneMode, pinyin1)
     s2 = Tone_Multi2Single(TuneMode, pinyin2)
