@@ -27,11 +27,10 @@ Partial Public Class frmMain
         Dim ms As MemoryStream = Nothing
         Dim UTF8Encoding As New UTF8Encoding
         Dim Utf16Encoding As New UnicodeEncoding()
-        Dim Utf16BEEncoding As New UnicodeEncoding()
         Dim Records As Integer
         Dim TableLine As String
         Dim TableBuf As New StringBuilder()
-        Dim OLTableFile As String
+        Dim TableFile As String
         Dim Key As String
         Dim ImportTMP As New List(Of String)
         Dim TableItems() As String
@@ -39,8 +38,8 @@ Partial Public Class frmMain
         Dim szHex As String = ""
         Dim i As Integer
         Dim items() As String
-        Dim szKey As String
-        Dim szTable As String
+        Dim szComment As String
+        Dim szSeparator As String
         Dim CutLinePos As Integer
         Dim fs As FileStream
         Dim bw As BinaryWriter
@@ -52,20 +51,20 @@ Partial Public Class frmMain
         Try
             ' Opened inside the Try, so a file that is not a zip archive is reported below.
             zip1 = ZipFile.Read(OpenFileDialog.FileName)
-            For Each zip As ZipEntry In zip1.Entries
+            For Each entry As ZipEntry In zip1.Entries
                 ms = New MemoryStream()
-                zip.Extract(ms)
+                entry.Extract(ms)
                 ms.Position = 0
                 Records = 0
                 blIsWordData = False
                 IsTXT = False
-                szTable = ","
+                szSeparator = ","
                 ''//判斷是否是UTF-16檔案
-                If IO.Path.GetExtension(zip.FileName).ToLower().Equals(".txt") Then
+                If IO.Path.GetExtension(entry.FileName).ToLower().Equals(".txt") Then
                     IsTXT = True
-                    szTable = vbTab
+                    szSeparator = vbTab
                 End If
-                ToolStripStatusLabel.Text = "匯入:" & zip.FileName
+                ToolStripStatusLabel.Text = "匯入:" & entry.FileName
                 Application.DoEvents()
                 ImportTMP.Clear()
                 ' Appends byte 10 after the extracted data, then rewinds so decoding starts at the
@@ -82,19 +81,19 @@ Partial Public Class frmMain
                 End If
                 ' Everything up to and including the first "?" is dropped when that "?" is on the
                 ' first line.
-                CutLinePos = TableLine.IndexOf(Convert.ToChar(63)) ''//移除第一行的"?"號
-                If CutLinePos >= 0 AndAlso CutLinePos < TableLine.IndexOf(Chr(10)) Then
+                CutLinePos = TableLine.IndexOf("?"c) ''//移除第一行的"?"號
+                If CutLinePos >= 0 AndAlso CutLinePos < TableLine.IndexOf(ControlChars.Lf) Then
                     TableLine = TableLine.Substring(CutLinePos + 1)
                 End If
 
                 ''//逐行進行資料處理
-                For Each Line As String In TableLine.Replace(Chr(34), "").Replace(vbCr, "").Split(Chr(10))
+                For Each Line As String In TableLine.Replace(ControlChars.Quote, "").Replace(vbCr, "").Split(ControlChars.Lf)
                     ' Quotes and CRs are already stripped, so a line that held only those also
                     ' counts as empty.
                     If Line.Length = 0 Then ''前1行是table標頭（這一行的內容不重要），所以忽略它，同時也避免空白行被匯入
                         Continue For
                     End If
-                    items = Line.Split(szTable)
+                    items = Line.Split(szSeparator)
                     If Not blIsWordData Then ''//判斷是否是適用的檔案
                         ' The first non-empty line must name a table in TabName; its index selects
                         ' the table for the rest of the entry. Without a match, nothing is read,
@@ -152,11 +151,11 @@ Partial Public Class frmMain
                             If blIsRead Then Continue For
                             ' An empty fourth field is stored as a single space so that the column
                             ' is never empty.
-                            szKey = items(3).Replace(vbCrLf, "\n").Trim
-                            If szKey.Length = 0 Then
-                                szKey = " "
+                            szComment = items(3).Replace(vbCrLf, "\n").Trim
+                            If szComment.Length = 0 Then
+                                szComment = " "
                             End If
-                            ImportTMP.Add(Key & vbTab & "0" & vbTab & szKey & vbTab & "Y" & vbLf)
+                            ImportTMP.Add(Key & vbTab & "0" & vbTab & szComment & vbTab & "Y" & vbLf)
                             Records += 1
                         Else
                             If items.Length <> 2 Then
@@ -208,7 +207,7 @@ Partial Public Class frmMain
                             TableBuf.Append(ImportTMP.Item(i))
                         Next
                         ' Table indexes 0-5 map to hkim_word_1 through hkim_word_6.
-                        OLTableFile = Replace(WORDTABLE_FILENAME, "XX", CutLinePos + 1)
+                        TableFile = Replace(WORDTABLE_FILENAME, "XX", CutLinePos + 1)
                     Else
                         For i = 0 To ImportTMP.Count - 1
                             items = ImportTMP(i).Split(vbTab)
@@ -218,15 +217,15 @@ Partial Public Class frmMain
                             items = Nothing
                         Next
                         ' Table indexes 6-11 map to hkim_phrase_1 through hkim_phrase_6.
-                        OLTableFile = Replace(PHRASETABLE_FILENAME, "XX", CutLinePos - 6 + 1)
+                        TableFile = Replace(PHRASETABLE_FILENAME, "XX", CutLinePos - 6 + 1)
                     End If
                     ' szAppPath is joined without a separator, so it must already end with one.
-                    ImportFile = szAppPath & OLTableFile
+                    ImportFile = szAppPath & TableFile
                     fs = New FileStream(ImportFile, FileMode.Create, FileAccess.Write)
                     bw = New BinaryWriter(fs, Encoding.Unicode)
                     ' A new UnicodeEncoding() is little-endian UTF-16, and GetBytes adds no
                     ' byte-order mark. The bytes are written as they are.
-                    bw.Write(Utf16BEEncoding.GetBytes(TableBuf.ToString()))
+                    bw.Write(Utf16Encoding.GetBytes(TableBuf.ToString()))
                     bw.Close()
                     fs.Close()
                 End If
@@ -257,7 +256,7 @@ Partial Public Class frmMain
     ''' through sender.
     ''' </summary>
     Private Sub lv_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvWord1.SelectedIndexChanged, lvWord6.SelectedIndexChanged, lvWord5.SelectedIndexChanged, lvWord4.SelectedIndexChanged, lvWord3.SelectedIndexChanged, lvWord2.SelectedIndexChanged, lvPP6.SelectedIndexChanged, lvPP5.SelectedIndexChanged, lvPP4.SelectedIndexChanged, lvPP3.SelectedIndexChanged, lvPP2.SelectedIndexChanged, lvPP1.SelectedIndexChanged
-        Dim blDisList As Boolean
+        Dim blEditable As Boolean
         Dim selPos As Integer
         Dim lvw As ListView
         ' Tabs 6 and above are phrase tables, so their list index is SelectedIndex - 6.
@@ -287,9 +286,9 @@ Partial Public Class frmMain
             End If
             selPos = lvw.SelectedItems(0).Index
             ' Modify and Delete are enabled only when column 5 is exactly "Y".
-            blDisList = lvWordItems(TabControl.SelectedIndex).Items(lvWord(TabControl.SelectedIndex).SelectedItems(0).Tag).SubItems(5).Text.Equals("Y")
-            btnDelete.Enabled = blDisList
-            btnModify.Enabled = blDisList
+            blEditable = lvWordItems(TabControl.SelectedIndex).Items(lvWord(TabControl.SelectedIndex).SelectedItems(0).Tag).SubItems(5).Text.Equals("Y")
+            btnDelete.Enabled = blEditable
+            btnModify.Enabled = blEditable
             If selPos = 0 Then
                 btnUp.Enabled = False
             Else

@@ -74,7 +74,7 @@ Partial Public Class frmMain
             Dim llvItem As ListViewItem = Nothing
             Dim Arrstr As New List(Of String)
             Dim ArrInt As New List(Of Integer)
-            Dim ArrPoint As New List(Of String)
+            Dim ArrEditable As New List(Of String)
             Dim FileText As String
             Dim Version() As String
 
@@ -117,9 +117,9 @@ Partial Public Class frmMain
                                 bufstr = Arrstr(k + 1)
                                 Arrstr(k + 1) = Arrstr(k)
                                 Arrstr(k) = bufstr
-                                bufstr = ArrPoint(k + 1)
-                                ArrPoint(k + 1) = ArrPoint(k)
-                                ArrPoint(k) = bufstr
+                                bufstr = ArrEditable(k + 1)
+                                ArrEditable(k + 1) = ArrEditable(k)
+                                ArrEditable(k) = bufstr
                                 IsSorted = True
                             End If
                         Next
@@ -128,9 +128,9 @@ Partial Public Class frmMain
 
                     For k = 0 To Arrstr.Count - 1
                         If k = 0 Then
-                            llvItem.SubItems.Add(Arrstr(k))     'Taiwanese Romanization
-                            llvItem.SubItems.Add(ArrInt(k))     'Taiwanese Counts
-                            llvItem.SubItems.Add(ArrPoint(k))     'Is Big5-compatible
+                            llvItem.SubItems.Add(Arrstr(k))     'related word
+                            llvItem.SubItems.Add(ArrInt(k))     'counter
+                            llvItem.SubItems.Add(ArrEditable(k))     'editable flag
                             ' Tag is the group's position in load order and is used to restore the
                             ' selection.
                             llvItem.Tag = ii                    'database index
@@ -142,27 +142,27 @@ Partial Public Class frmMain
                             ' contain it.
                             objPPList.Items(ii - 1).SubItems(1).Text &= PP_SPLIT_CHAR & Arrstr(k)
                             objPPList.Items(ii - 1).SubItems(2).Text &= PP_SPLIT_CHAR & ArrInt(k)
-                            objPPList.Items(ii - 1).SubItems(3).Text &= PP_SPLIT_CHAR & ArrPoint(k)
+                            objPPList.Items(ii - 1).SubItems(3).Text &= PP_SPLIT_CHAR & ArrEditable(k)
                         End If
                     Next
                     szTmpTarget = words(0)
                     Arrstr.Clear()
                     ArrInt.Clear()
-                    ArrPoint.Clear()
+                    ArrEditable.Clear()
                 End If
                 If words.Length > 1 Then Arrstr.Add(words(1))
                 If words.Length > 2 Then
                     ArrInt.Add(Convert.ToInt32(words(2)))
                 ElseIf words.Length = 2 Then
                     ArrInt.Add(0)
-                    ArrPoint.Add("Y")
+                    ArrEditable.Add("Y")
                 End If
-                If words.Length > 3 Then ArrPoint.Add(words(3))
+                If words.Length > 3 Then ArrEditable.Add(words(3))
             Next
 
             Arrstr = Nothing
             ArrInt = Nothing
-            ArrPoint = Nothing
+            ArrEditable = Nothing
             ' ii groups were filled; when none were, the array becomes empty.
             ReDim Preserve objPPList.Items(ii - 1)
 
@@ -462,7 +462,7 @@ Partial Public Class frmMain
         Dim sb As StringBuilder
         Dim FileWriter As BinaryWriter
         Dim objItem As ListViewItem
-        Dim taiwanese_count, orderpronuns As String()
+        Dim splitCounter, splitEditable As String()
         Dim unique_count As Integer
         Dim stridx As Integer
         Dim vocab As String
@@ -480,11 +480,11 @@ Partial Public Class frmMain
             TextFileEncoder = New UnicodeEncoding()
             unique_count = 0
             For Each objItem In objList.Items
-                taiwanese_count = objItem.SubItems(2).Text.Split(PP_SPLIT_CHAR)
-                orderpronuns = objItem.SubItems(3).Text.Split(PP_SPLIT_CHAR)
+                splitCounter = objItem.SubItems(2).Text.Split(PP_SPLIT_CHAR)
+                splitEditable = objItem.SubItems(3).Text.Split(PP_SPLIT_CHAR)
                 stridx = 0
                 For Each vocab In objItem.SubItems(1).Text.Split(PP_SPLIT_CHAR)
-                    sb.Append(String.Concat(objItem.Text, ControlChars.Tab, vocab, ControlChars.Tab, taiwanese_count(stridx), ControlChars.Tab, orderpronuns(stridx), vbLf))
+                    sb.Append(String.Concat(objItem.Text, ControlChars.Tab, vocab, ControlChars.Tab, splitCounter(stridx), ControlChars.Tab, splitEditable(stridx), vbLf))
                     stridx = stridx + 1
                     unique_count = unique_count + 1
                 Next

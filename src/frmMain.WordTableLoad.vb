@@ -69,9 +69,9 @@ Partial Public Class frmMain
                     ' A failure here is ignored, so SysWordTabVersion keeps the value it had from
                     ' an earlier table.
                     If System.IO.File.Exists(szSysPath & szWordTabName) Then
-                        Dim sRTXf1 As New StreamReader(szSysPath & szWordTabName, System.Text.Encoding.Unicode)
-                        SysWordTabVersion = sRTXf1.ReadLine.Split(" ").GetValue(0)
-                        sRTXf1.Close()
+                        Dim mSysReader As New StreamReader(szSysPath & szWordTabName, System.Text.Encoding.Unicode)
+                        SysWordTabVersion = mSysReader.ReadLine.Split(" ").GetValue(0)
+                        mSysReader.Close()
                     End If
                 Catch ex As Exception
                     'NOP'
@@ -83,11 +83,11 @@ Partial Public Class frmMain
                 hMFile.Close()
                 Try
                     Dim nLinIndex As Integer, nItemCount As Integer
-                    Dim szRTXData As String
+                    Dim szTabText As String
 
                     Dim mEncoding As New System.Text.UnicodeEncoding
-                    szRTXData = mEncoding.GetString(DBytes)
-                    Dim mLines() As String = szRTXData.Split(vbLf)
+                    szTabText = mEncoding.GetString(DBytes)
+                    Dim mLines() As String = szTabText.Split(vbLf)
                     Dim maStr() As String = mLines(0).Split(" ")
                     WordTabVersion = maStr(0)
                     ' The header is "version count", with the count in hex, so "1A" means 26
