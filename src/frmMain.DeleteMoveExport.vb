@@ -1,10 +1,6 @@
-Imports System.Drawing.Drawing2D
 Imports System.IO
-Imports System.Runtime.InteropServices
 Imports System.Text
-Imports System.Windows.Forms.ListView
 Imports Ionic.Zip
-Imports Microsoft.Win32
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form

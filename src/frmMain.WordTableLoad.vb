@@ -1,5 +1,4 @@
 Imports System.IO
-Imports Ionic.Zip
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 

@@ -1,7 +1,3 @@
-Imports System.IO
-Imports Ionic.Zip
-
-
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
