@@ -235,7 +235,6 @@ Partial Public Class frmMain
         Dim lvw As ListView
         Dim iOldPosition As Integer = -1
         Dim iNewPosition As Integer = -1
-        Dim tempsource As String
         Dim szFilter As String
         Dim iFilterMode As Integer
 
@@ -273,11 +272,9 @@ Partial Public Class frmMain
         totalcnt = 0
 
         For Each llvwItem In lvWordItems(Index).Items
-            tempsource = llvwItem.Text
-
             If iFilterMode = 1 Then
                 ' 開頭篩選
-                If Not (tempsource.IndexOf(szFilter) = 0) Then Continue For
+                If Not (llvwItem.Text.IndexOf(szFilter) = 0) Then Continue For
             ElseIf iFilterMode = 2 Then
                 ' 一般篩選
                 If llvwItem.SubItems.Item(1).Text.IndexOf(szFilter) < 0 AndAlso llvwItem.SubItems.Item(2).Text.IndexOf(szFilter) < 0 Then
@@ -322,7 +319,6 @@ Partial Public Class frmMain
         Dim llvwItem As ListViewItem = Nothing
         Dim lvw As ListView
         Dim iOldPosition As Integer = -1
-        Dim szTmp As String
         Dim szFilter As String
 
         ' This must run only for a real index, because lvPPItems(-1) would throw.
@@ -348,11 +344,9 @@ Partial Public Class frmMain
         totalcnt = 0
 
         For Each llvwItem In lvPPItems(Index).Items
-            szTmp = llvwItem.Text
-
             ' An empty filter shows every item. Otherwise this is a substring match on the text or
             ' subitem 1, with no prefix mode.
-            If szFilter.Length <= 0 OrElse szTmp.IndexOf(szFilter) >= 0 OrElse llvwItem.SubItems.Item(1).Text.IndexOf(szFilter) >= 0 Then
+            If szFilter.Length <= 0 OrElse llvwItem.Text.IndexOf(szFilter) >= 0 OrElse llvwItem.SubItems.Item(1).Text.IndexOf(szFilter) >= 0 Then
                 llvwItems(totalcnt) = llvwItem
 
                 If prePPSelectedTag(Index) >= 0 AndAlso llvwItem.Tag = prePPSelectedTag(Index) Then
