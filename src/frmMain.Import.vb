@@ -173,7 +173,7 @@ Partial Public Class frmMain
                             ' The phrase key starts with the decimal code point of the first
                             ' character, e.g. "一" -> 19968. A row that begins with the whole key,
                             ' words included, is a duplicate.
-                            Key = CStr(Char.ConvertToUtf32(items(0).Trim(), 0)) & vbTab & items(0).Trim() & vbTab & items(1).Trim() ''//符號 = KEY
+                            Key = Char.ConvertToUtf32(items(0).Trim(), 0) & vbTab & items(0).Trim() & vbTab & items(1).Trim() ''//符號 = KEY
                             For Each tmpLine As String In ImportTMP ''檢查符號是否已存在？
                                 If tmpLine.StartsWith(Key & vbTab, StringComparison.Ordinal) Then
                                     blIsRead = True '' //符號已存在，不必再加入了
@@ -181,7 +181,7 @@ Partial Public Class frmMain
                                 End If
                             Next
                             If blIsRead Then Continue For
-                            ImportTMP.Add(CStr(Char.ConvertToUtf32(items(0).Trim(), 0)) & vbTab & items(0).Trim() & vbTab & items(1).Trim & vbTab & _
+                            ImportTMP.Add(Char.ConvertToUtf32(items(0).Trim(), 0) & vbTab & items(0).Trim() & vbTab & items(1).Trim & vbTab & _
                                      "0" & vbTab & "Y" & vbLf)
                             Records += 1
                         End If

@@ -118,7 +118,7 @@ Module mdlMain
     strOutPinyin = Tone_Split(Pinyin)
     ' The tone digit picks a column of ValidMultiTone, so it must be 0 to 8 and TuneMode 0 to 5,
     ' or indexing throws.
-    If strOutPinyin(1).Length > 0 Then strOutPinyin(1) = CType(ValidMultiTone(TuneMode, CInt(strOutPinyin(1))), String)
+    If strOutPinyin(1).Length > 0 Then strOutPinyin(1) = ValidMultiTone(TuneMode, CInt(strOutPinyin(1)))
     Tone_Single2Multi = Join(strOutPinyin, "")
   End Function
 
@@ -144,7 +144,7 @@ Module mdlMain
       ' unchanged.
       For X = 1 To UBound(ValidMultiTone, 2)
         If CDbl(strOutPinyin(1)) = ValidMultiTone(TuneMode, X) Then
-          strOutPinyin(1) = CType(X, String)
+          strOutPinyin(1) = X
           Exit For
         End If
       Next
